@@ -66,7 +66,7 @@ Class Script2exe
 			proc.StandardInput.WriteLine("                ")
 			proc.StandardInput.WriteLine("                match(tmp,figpat);")
 			proc.StandardInput.WriteLine("			zzz=substr(tmp,RSTART,RLENGTH);")
-			proc.StandardInput.WriteLine("			gsub(/s./,""."",zzz)")
+			proc.StandardInput.WriteLine("			gsub(/[sS]./,""."",zzz)")
 			proc.StandardInput.WriteLine("			gsub(/ /,"""",zzz)")
 			proc.StandardInput.WriteLine("			gsub(/and/,"","",zzz)")
 			proc.StandardInput.WriteLine("			gsub(/,$/,"""",zzz)")
@@ -116,7 +116,7 @@ Class Script2exe
 			proc.StandardInput.WriteLine("		if($i ~ fugo){")
 			proc.StandardInput.WriteLine("				if( b != """"  && a !="""" ){")
 			proc.StandardInput.WriteLine("					match(b,/^[0-9]+/);")
-			proc.StandardInput.WriteLine("					a = b ""\t"" a "" "" b;")
+			proc.StandardInput.WriteLine("					a = b ""\t"" a b;")
 			' The value is the count of leading digits in the numeral, which acomp uses as the
 			' first sort key, so 9 comes before 10 and 10 before 100.
 			proc.StandardInput.WriteLine("				 	aaa[a]=RLENGTH;")
