@@ -1,8 +1,8 @@
 Class Script2exe
 	Shared Sub Main(args As String())
 		' "-f -" makes mawk read its program from stdin. Each argument follows as a data file,
-		' appended unquoted.
-		Dim CommandLine As String = " -f - "
+		' passed whole as an argument of its own.
+		Dim CommandLine As New List(Of String) From {"-f", "-"}
 		Dim CommandName As String = "mawk.exe"
 		Dim CommandInfo As ProcessStartInfo
 		Dim CommandVersion As String = " {1.3.3 Adaptation for MBCS (P. yedoensis R28) by KIMURA Koichi} "
@@ -13,13 +13,12 @@ Class Script2exe
 		If args.Length = 0 Then
 		Else
 			For Each i In args
-				CommandLine = CommandLine + " " + i
+				CommandLine.Add(i)
 			Next
 		End If
 		' Written to stderr so stdout carries only the script's output.
 		Console.Error.WriteLine(CommandName + CommandVersion + " expected for this EXE.")
-		CommandInfo = New ProcessStartInfo(CommandName)
-		CommandInfo.Arguments = CommandLine
+		CommandInfo = New ProcessStartInfo(CommandName, CommandLine)
 		' Required for redirecting standard input.
 		CommandInfo.UseShellExecute = False
 		CommandInfo.RedirectStandardInput = True

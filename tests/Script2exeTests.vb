@@ -2,11 +2,12 @@ Imports Xunit
 
 Public Class Script2exeTests
 	' Starts the built program as its users do, in the folder that holds App.dll and the shipped
-	' lists, with mawk.exe found on PATH, and returns what it prints on standard output.
+	' lists, with mawk.exe found on PATH, and returns what it prints on standard output. The text
+	' file's name holds a space, as a user's may.
 	Private Shared Function Run(text As String) As String
-		Dim textFile As String = Path.GetTempFileName()
+		Dim textFile As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + " patent.txt")
 		File.WriteAllText(textFile, text)
-		Dim info As New ProcessStartInfo("dotnet", "App.dll NOISE.txt BIGNOISE.txt " + textFile)
+		Dim info As New ProcessStartInfo("dotnet", {"App.dll", "NOISE.txt", "BIGNOISE.txt", textFile})
 		info.WorkingDirectory = AppContext.BaseDirectory
 		info.UseShellExecute = False
 		info.RedirectStandardOutput = True
