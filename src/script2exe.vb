@@ -4,25 +4,18 @@ Class Script2exe
 		' passed whole as an argument of its own.
 		Dim CommandLine As New List(Of String) From {"-f", "-"}
 		Dim CommandName As String = "mawk.exe"
-		Dim CommandInfo As ProcessStartInfo
 		Dim CommandVersion As String = " {1.3.3 Adaptation for MBCS (P. yedoensis R28) by KIMURA Koichi} "
 
-		Dim i As String
-		Dim proc As Process
-
-		If args.Length = 0 Then
-		Else
-			For Each i In args
-				CommandLine.Add(i)
-			Next
-		End If
+		For Each arg As String In args
+			CommandLine.Add(arg)
+		Next
 		' Written to stderr so stdout carries only the script's output.
 		Console.Error.WriteLine(CommandName + CommandVersion + " expected for this EXE.")
-		CommandInfo = New ProcessStartInfo(CommandName, CommandLine)
+		Dim CommandInfo As New ProcessStartInfo(CommandName, CommandLine)
 		' Required for redirecting standard input.
 		CommandInfo.UseShellExecute = False
 		CommandInfo.RedirectStandardInput = True
-		proc = Process.Start(CommandInfo)
+		Dim proc As Process = Process.Start(CommandInfo)
 		Try
 
 			proc.StandardInput.WriteLine("")
