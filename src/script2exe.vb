@@ -15,8 +15,7 @@ Class Script2exe
 		' Required for redirecting standard input.
 		CommandInfo.UseShellExecute = False
 		CommandInfo.RedirectStandardInput = True
-		Dim proc As Process = Process.Start(CommandInfo)
-		Try
+		Using proc As Process = Process.Start(CommandInfo)
 
 			proc.StandardInput.WriteLine("")
 			proc.StandardInput.WriteLine("")
@@ -220,11 +219,7 @@ Class Script2exe
 			' Waiting for exit before closing would block forever.
 			proc.StandardInput.Close()
 			proc.WaitForExit()
-		Finally
-			If proc IsNot Nothing Then
-				proc.Dispose()
-			End If
 
-		End Try
+		End Using
 	End Sub
 End Class
